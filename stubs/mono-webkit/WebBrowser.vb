@@ -17,7 +17,7 @@ End Class
     Inherits ProxyAttribute
 
     Public Overrides Function CreateInstance(ByVal ServerType As Type) As MarshalByRefObject
-        Return New Dispatcher(ServerType).GetTransparentProxy()
+        Return New Dispatcher().GetTransparentProxy()
     End Function
 End Class
 
@@ -27,8 +27,12 @@ Public Class Dispatcher
 
     Private ReadOnly Engine As New Browser
 
-    Public Sub New(ByVal ServerType As Type)
-        MyBase.New(ServerType)
+    ''' <summary>
+    ''' A proxy of the interface, not of the class: Mono can't call a proxy of a context-bound class
+    ''' from the finalizer thread, where WebBrowser's Dispose calls Shutdown.
+    ''' </summary>
+    Public Sub New()
+        MyBase.New(GetType(IWebBrowser))
     End Sub
 
     Public Property TypeName As String Implements IRemotingTypeInfo.TypeName
