@@ -122,7 +122,7 @@ Public Class frmMain
                     If p.X = -1 And TargetWebBrowser.Document.All.Item(i).OffsetRectangle.Y = -1 Then
                         Continue For
                     Else
-                        TargetWebBrowser.Document.All.Item(i).Style = "font-size=200%; color: #333333; background-color: #FFFF00; font-weight: bold;"
+                        TargetWebBrowser.Document.All.Item(i).Style = "font-size: 200%; color: #333333; background-color: #FFFF00; font-weight: bold;"
                     End If
                 End If
             End If
