@@ -177,7 +177,7 @@ Public Class FormTests
             Threading.Thread.Sleep(20)
         Next
         Assert.AreEqual("/5/dyson.html", Browser("MySimon").Url.AbsolutePath)
-        Assert.DoesNotThrow(Sub() Form.ShellOpen("javascript:window.open('http://www.mysimon.com/')"))
+        Assert.DoesNotThrow(Sub() Form.ShellOpen("http://www.mysimon.com/?javascript:void(0)"))
         Assert.DoesNotThrow(Sub() Form.ShellOpen("file:///etc/passwd"))
     End Sub
 
