@@ -162,12 +162,14 @@ Friend Class PageView
     Private ReadOnly Browser As Browser
     Private ReadOnly Runs As New List(Of (Text As String, Href As String, Box As Rectangle))
     Private ReadOnly Tops As New Dictionary(Of HtmlNode, Integer)
+    Private ReadOnly Underlined As Font
     Private X, Y As Integer
 
     Public Sub New(ByVal Browser As Browser)
         Me.Browser = Browser
         AutoScroll = True
         BackColor = Color.White
+        Underlined = New Font(Font, FontStyle.Underline)
     End Sub
 
     Private Sub Arrange()
@@ -213,8 +215,7 @@ Friend Class PageView
         For Each Run In Runs
             Dim Box As Rectangle = Run.Box
             Box.Offset(AutoScrollPosition)
-            Dim Style As Font = If(Run.Href Is Nothing, Font, New Font(Font, FontStyle.Underline))
-            TextRenderer.DrawText(e.Graphics, Run.Text, Style, Box.Location, If(Run.Href Is Nothing, ForeColor, Color.Blue))
+            TextRenderer.DrawText(e.Graphics, Run.Text, If(Run.Href Is Nothing, Font, Underlined), Box.Location, If(Run.Href Is Nothing, ForeColor, Color.Blue))
         Next
     End Sub
 
