@@ -67,7 +67,7 @@ Module Program
             Dim Count As Integer = 0
             For Index As Integer = 0 To Catalog.Length - 1
                 Dim Product As String() = Catalog(Index)
-                If Product(0).Split(" "c).Contains(Site.Key) AndAlso Keywords.All(Function(Keyword) Product(1).IndexOf(Keyword, StringComparison.OrdinalIgnoreCase) >= 0) Then
+                If Carries(Product, Site.Key) AndAlso Keywords.All(Function(Keyword) Product(1).IndexOf(Keyword, StringComparison.OrdinalIgnoreCase) >= 0) Then
                     Results.AppendFormat("<tr><td><a href=""/product/{0}"">{1}</a></td><td>{2}</td></tr>", Index, Net.WebUtility.HtmlEncode(Product(1)), Product(2))
                     Count += 1
                 End If
@@ -76,11 +76,16 @@ Module Program
             Return Html(Site.Host, If(Site.Key = "amazon", String.Format(AmazonPage, Listing), Listing))
         End If
         Found = Regex.Match(Address.AbsolutePath, "^/product/(\d+)$")
-        If Found.Success AndAlso CInt(Found.Groups(1).Value) < Catalog.Length AndAlso Catalog(CInt(Found.Groups(1).Value))(0).Split(" "c).Contains(Site.Key) Then
-            Dim Product As String() = Catalog(CInt(Found.Groups(1).Value))
-            Return Html(Site.Host, "<h1>" & Net.WebUtility.HtmlEncode(Product(1)) & "</h1><p>" & Product(2) & "</p>")
+        Dim Linked As String() = If(Found.Success, Catalog.ElementAtOrDefault(CInt(Found.Groups(1).Value)), Nothing)
+        If Linked IsNot Nothing AndAlso Carries(Linked, Site.Key) Then
+            Return Html(Site.Host, "<h1>" & Net.WebUtility.HtmlEncode(Linked(1)) & "</h1><p>" & Linked(2) & "</p>")
         End If
         Return Nothing
+    End Function
+
+    ''' <summary>Whether the site with that key carries the catalog's product.</summary>
+    Function Carries(ByVal Product As String(), ByVal Key As String) As Boolean
+        Return Product(0).Split(" "c).Contains(Key)
     End Function
 
     Function Html(ByVal Title As String, ByVal Body As String) As String
