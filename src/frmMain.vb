@@ -32,37 +32,37 @@ Public Class frmMain
     ''' Navigate only starts the load, and the return value is always 1.
     ''' </summary>
     Function SearchCNET(ByRef TargetWebBrowser As WebBrowser, ByVal Keywords As String)
-        TargetWebBrowser.Navigate("http://shopper.cnet.com/4144-5_9-0.html?query=" & Keywords)
+        TargetWebBrowser.Navigate("http://shopper.cnet.com/4144-5_9-0.html?query=" & Uri.EscapeDataString(Keywords))
         Return (1)
 
     End Function
     Function SearchAmazon(ByRef TargetWebBrowser As WebBrowser, ByVal Keywords As String)
-        TargetWebBrowser.Navigate("http://www.amazon.com/gp/search?ie=UTF8&keywords=" & Keywords & "&tag=YOUR-AFFILIATE-TAG&index=blended&linkCode=ur2&camp=1789&creative=9325")
+        TargetWebBrowser.Navigate("http://www.amazon.com/gp/search?ie=UTF8&keywords=" & Uri.EscapeDataString(Keywords) & "&tag=YOUR-AFFILIATE-TAG&index=blended&linkCode=ur2&camp=1789&creative=9325")
         Return (1)
 
     End Function
     Function SearchPriceRunner(ByRef TargetWebBrowser As WebBrowser, ByVal Keywords As String)
-        TargetWebBrowser.Navigate("http://www.pricerunner.com/search?q=" & Keywords)
+        TargetWebBrowser.Navigate("http://www.pricerunner.com/search?q=" & Uri.EscapeDataString(Keywords))
         Return (1)
 
     End Function
     Function SearchMySimon(ByRef TargetWebBrowser As WebBrowser, ByVal Keywords As String)
-        TargetWebBrowser.Navigate("http://www.mysimon.com/5/" & Keywords & ".html")
+        TargetWebBrowser.Navigate("http://www.mysimon.com/5/" & Uri.EscapeDataString(Keywords) & ".html")
         Return (1)
 
     End Function
     Function SearchNexTag(ByRef TargetWebBrowser As WebBrowser, ByVal Keywords As String)
-        TargetWebBrowser.Navigate("http://www.nextag.com/" & Keywords & "/search-html")
+        TargetWebBrowser.Navigate("http://www.nextag.com/" & Uri.EscapeDataString(Keywords) & "/search-html")
         Return (1)
 
     End Function
     Function SearchPriceWatch(ByRef TargetWebBrowser As WebBrowser, ByVal Keywords As String)
-        TargetWebBrowser.Navigate("http://castle.pricewatch.com/s/search.asp?s=" & Keywords)
+        TargetWebBrowser.Navigate("http://castle.pricewatch.com/s/search.asp?s=" & Uri.EscapeDataString(Keywords))
         Return (1)
 
     End Function
     Function SearchEbay(ByRef TargetWebBrowser As WebBrowser, ByVal Keywords As String)
-        TargetWebBrowser.Navigate("http://search.ebay.com/search/search.dll?satitle=" & Keywords)
+        TargetWebBrowser.Navigate("http://search.ebay.com/search/search.dll?satitle=" & Uri.EscapeDataString(Keywords))
         Return (1)
 
     End Function
@@ -503,7 +503,7 @@ Public Class frmMain
 
     End Sub
     Private Sub ResultsGrid_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles ResultsGrid.CellContentClick
-        If (ResultsGrid.CurrentCell.Value) = "View" Then
+        If "View".Equals(ResultsGrid.CurrentCell.Value) Then
             Dim SelectedRow As Integer
 
             SelectedRow = ResultsGrid.CurrentCell.RowIndex

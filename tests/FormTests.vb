@@ -102,6 +102,11 @@ Public Class FormTests
         Assert.AreEqual("Result Summary", Form.Main.Text)
         Assert.AreEqual("http://www.mysimon.com/5/dyson%20vacuum.html", Browser("MySimon").Url.AbsoluteUri)
         Assert.IsTrue(Elements("PriceWatch", "A").Any(Function(Link) Link.InnerText = "Dyson Vacuum DC25"))
+        Form.Dispose()
+        Search("dyson & vacuum #1 100%", "Amazon", "MySimon")
+        For Each Site As String In {"Amazon", "MySimon"}
+            Assert.IsTrue(Browser(Site).Document.All.Cast(Of HtmlElement).Any(Function(Element) Element.InnerText = "0 results for dyson & vacuum #1 100%"), Site)
+        Next
     End Sub
 
     <Test>
@@ -147,9 +152,11 @@ Public Class FormTests
     <Test>
     Public Sub ViewSelectsTheSiteTab()
         Search("dyson", "Amazon", "PriceRunner", "MySimon")
-        Form.ResultsGrid.CurrentCell = Form.ResultsGrid.Rows(2).Cells(3)
-        GetType(DataGridView).GetMethod("OnCellContentClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Form.ResultsGrid, {New DataGridViewCellEventArgs(3, 2)})
-        Assert.AreEqual("MySimon", Form.MainTabset.SelectedTab.Name)
+        For Each Column As Integer In {0, 3}
+            Form.ResultsGrid.CurrentCell = Form.ResultsGrid.Rows(2).Cells(Column)
+            GetType(DataGridView).GetMethod("OnCellContentClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Form.ResultsGrid, {New DataGridViewCellEventArgs(Column, 2)})
+            Assert.AreEqual(If(Column = 0, "Main", "MySimon"), Form.MainTabset.SelectedTab.Name)
+        Next
     End Sub
 
     <Test>
