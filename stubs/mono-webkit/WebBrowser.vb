@@ -182,7 +182,7 @@ Friend Class PageView
         If Node.NodeType = HtmlNodeType.Text Then
             Dim Text As String = Regex.Replace(HtmlEntity.DeEntitize(Node.InnerText), "\s+", " ").Trim()
             If Text = "" Then Return
-            Dim Width As Integer = TextRenderer.MeasureText(Text & " ", Font).Width
+            Dim Width As Integer = TextRenderer.MeasureText(Text & " ", Font, Size.Empty, TextFormatFlags.NoPrefix).Width
             If X > 0 And X + Width > ClientSize.Width Then NewLine()
             Runs.Add((Text, Href, New Rectangle(X, Y, Width, Font.Height)))
             X += Width
@@ -215,7 +215,7 @@ Friend Class PageView
         For Each Run In Runs
             Dim Box As Rectangle = Run.Box
             Box.Offset(AutoScrollPosition)
-            TextRenderer.DrawText(e.Graphics, Run.Text, If(Run.Href Is Nothing, Font, Underlined), Box.Location, If(Run.Href Is Nothing, ForeColor, Color.Blue))
+            TextRenderer.DrawText(e.Graphics, Run.Text, If(Run.Href Is Nothing, Font, Underlined), Box.Location, If(Run.Href Is Nothing, ForeColor, Color.Blue), TextFormatFlags.NoPrefix)
         Next
     End Sub
 
