@@ -177,24 +177,24 @@ Public Class frmMain
 
             '**** Top ToolBar
 
-            If MatchPattern(TargetWebBrowser, i, "td", "width", "200") Then ClearElement(TargetWebBrowser, CInt(i))
-            If MatchPattern(TargetWebBrowser, i, "table", "id", "subnavAndSearchTable") Then ClearElement(TargetWebBrowser, CInt(i))
-            If MatchPattern(TargetWebBrowser, i, "table", "className", "tabs") Then ClearElement(TargetWebBrowser, CInt(i))
-            If MatchPattern(TargetWebBrowser, i, "table", "id", "a9searchBoxTable") Then ClearElement(TargetWebBrowser, CInt(i))
-            If MatchPattern(TargetWebBrowser, i, "table", "className", "howsMySearchTable") Then ClearElement(TargetWebBrowser, CInt(i))
-            If MatchPattern(TargetWebBrowser, i, "table", "id", "rhf_table") Then ClearElement(TargetWebBrowser, CInt(i))
+            If MatchPattern(TargetWebBrowser, i, "td", "width", "200") Then ClearElement(TargetWebBrowser, i)
+            If MatchPattern(TargetWebBrowser, i, "table", "id", "subnavAndSearchTable") Then ClearElement(TargetWebBrowser, i)
+            If MatchPattern(TargetWebBrowser, i, "table", "className", "tabs") Then ClearElement(TargetWebBrowser, i)
+            If MatchPattern(TargetWebBrowser, i, "table", "id", "a9searchBoxTable") Then ClearElement(TargetWebBrowser, i)
+            If MatchPattern(TargetWebBrowser, i, "table", "className", "howsMySearchTable") Then ClearElement(TargetWebBrowser, i)
+            If MatchPattern(TargetWebBrowser, i, "table", "id", "rhf_table") Then ClearElement(TargetWebBrowser, i)
             '**** Bottom Bar
             'When searching for departments, bargraphs etc it makes life more difficult
-            If MatchPattern(TargetWebBrowser, i, "table", "bgcolor", "#999999") Then ClearElement(TargetWebBrowser, CInt(i))
-            If MatchPattern(TargetWebBrowser, i, "table", "className", "bottomNavLinks") Then ClearElement(TargetWebBrowser, CInt(i))
-            If MatchPattern(TargetWebBrowser, i, "center", "className", "tiny") Then ClearElement(TargetWebBrowser, CInt(i))
+            If MatchPattern(TargetWebBrowser, i, "table", "bgcolor", "#999999") Then ClearElement(TargetWebBrowser, i)
+            If MatchPattern(TargetWebBrowser, i, "table", "className", "bottomNavLinks") Then ClearElement(TargetWebBrowser, i)
+            If MatchPattern(TargetWebBrowser, i, "center", "className", "tiny") Then ClearElement(TargetWebBrowser, i)
             '***** Results Area
-            If MatchPattern(TargetWebBrowser, i, "table", "className", "gradientTable") Then ClearElement(TargetWebBrowser, CInt(i))
+            If MatchPattern(TargetWebBrowser, i, "table", "className", "gradientTable") Then ClearElement(TargetWebBrowser, i)
             'main results frame
-            If MatchPattern(TargetWebBrowser, i, "table", "className", "tigerTableAdv") Then ClearElement(TargetWebBrowser, CInt(i))
+            If MatchPattern(TargetWebBrowser, i, "table", "className", "tigerTableAdv") Then ClearElement(TargetWebBrowser, i)
             '**** Fooer bar (Not much here at all)
-            If MatchPattern(TargetWebBrowser, i, "div", "className", "searchTipsDiv") Then ClearElement(TargetWebBrowser, CInt(i))
-            If MatchPattern(TargetWebBrowser, i, "div", "className", "seeMoreResults") Then ClearElement(TargetWebBrowser, CInt(i))
+            If MatchPattern(TargetWebBrowser, i, "div", "className", "searchTipsDiv") Then ClearElement(TargetWebBrowser, i)
+            If MatchPattern(TargetWebBrowser, i, "div", "className", "seeMoreResults") Then ClearElement(TargetWebBrowser, i)
         Next i
         Return (-1)
 
