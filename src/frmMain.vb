@@ -119,7 +119,7 @@ Public Class frmMain
                     Dim p As System.Drawing.Rectangle = TargetWebBrowser.Document.All.Item(i).OffsetRectangle
                     ' An offset rectangle at X -1 and Y -1 is taken as not laid out on the page,
                     ' so that element keeps its style.
-                    If p.X = -1 And TargetWebBrowser.Document.All.Item(i).OffsetRectangle.Y = -1 Then
+                    If p.X = -1 And p.Y = -1 Then
                         Continue For
                     Else
                         TargetWebBrowser.Document.All.Item(i).Style = "font-size: 200%; color: #333333; background-color: #FFFF00; font-weight: bold;"
