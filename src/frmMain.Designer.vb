@@ -32,8 +32,8 @@ Partial Class frmMain
         Me.Service = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.Status = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.ResultsJump = New System.Windows.Forms.DataGridViewLinkColumn()
-        Me.Button2 = New System.Windows.Forms.Button()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.EnlargePricesButton = New System.Windows.Forms.Button()
+        Me.StripDownButton = New System.Windows.Forms.Button()
         Me.StatusText = New System.Windows.Forms.Label()
         Me.LayoutMainPage = New System.Windows.Forms.TableLayoutPanel()
         Me.Heading = New System.Windows.Forms.PictureBox()
@@ -107,8 +107,8 @@ Partial Class frmMain
         '
         'ResultsSplitPanel.Panel2
         '
-        Me.ResultsSplitPanel.Panel2.Controls.Add(Me.Button2)
-        Me.ResultsSplitPanel.Panel2.Controls.Add(Me.Button1)
+        Me.ResultsSplitPanel.Panel2.Controls.Add(Me.EnlargePricesButton)
+        Me.ResultsSplitPanel.Panel2.Controls.Add(Me.StripDownButton)
         Me.ResultsSplitPanel.Panel2.Controls.Add(Me.StatusText)
         Me.ResultsSplitPanel.Size = New System.Drawing.Size(696, 430)
         Me.ResultsSplitPanel.SplitterDistance = 376
@@ -185,25 +185,25 @@ Partial Class frmMain
         Me.ResultsJump.Name = "ResultsJump"
         Me.ResultsJump.ReadOnly = True
         '
-        'Button2
+        'EnlargePricesButton
         '
-        Me.Button2.Location = New System.Drawing.Point(509, 8)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(184, 23)
-        Me.Button2.TabIndex = 2
-        Me.Button2.Text = "Try Enlarge Prices"
-        Me.Button2.UseVisualStyleBackColor = True
-        Me.Button2.Visible = False
+        Me.EnlargePricesButton.Location = New System.Drawing.Point(509, 8)
+        Me.EnlargePricesButton.Name = "EnlargePricesButton"
+        Me.EnlargePricesButton.Size = New System.Drawing.Size(184, 23)
+        Me.EnlargePricesButton.TabIndex = 2
+        Me.EnlargePricesButton.Text = "Try Enlarge Prices"
+        Me.EnlargePricesButton.UseVisualStyleBackColor = True
+        Me.EnlargePricesButton.Visible = False
         '
-        'Button1
+        'StripDownButton
         '
-        Me.Button1.Location = New System.Drawing.Point(8, 8)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(200, 23)
-        Me.Button1.TabIndex = 1
-        Me.Button1.Text = "Try Strip Down (Optimized)"
-        Me.Button1.UseVisualStyleBackColor = True
-        Me.Button1.Visible = False
+        Me.StripDownButton.Location = New System.Drawing.Point(8, 8)
+        Me.StripDownButton.Name = "StripDownButton"
+        Me.StripDownButton.Size = New System.Drawing.Size(200, 23)
+        Me.StripDownButton.TabIndex = 1
+        Me.StripDownButton.Text = "Try Strip Down (Optimized)"
+        Me.StripDownButton.UseVisualStyleBackColor = True
+        Me.StripDownButton.Visible = False
         '
         'StatusText
         '
@@ -486,8 +486,8 @@ Partial Class frmMain
     Friend WithEvents eBayDone As System.Windows.Forms.Timer
     Friend WithEvents StatusText As System.Windows.Forms.Label
     Friend WithEvents OverallStatus As System.Windows.Forms.Timer
-    Friend WithEvents Button2 As System.Windows.Forms.Button
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents EnlargePricesButton As System.Windows.Forms.Button
+    Friend WithEvents StripDownButton As System.Windows.Forms.Button
     Friend WithEvents ResultsGrid As ZenPricesDesktop.usrDataGridView
 
 End Class
